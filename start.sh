@@ -17,6 +17,6 @@ trap 'kill $M; nginx -p "$PWD/" -c nginx.conf -s stop; $P' EXIT
 trap exit INT TERM
 nginx -p "$PWD/" -c nginx.conf
 U=http://127.0.0.1:8080/Admin/promocion.aspx?tipo=Calendario
-until curl -sfo /dev/null $U; do sleep 1; done
+curl -sfo /dev/null --retry 60 --retry-delay 1 $U
 echo $U
 if [ "$1" = test ]; then sql tests/rows.sql; dotnet test tests; else wait; fi
