@@ -22,7 +22,7 @@ Public Class PageTests
         Assert.Equal({Row(13, 1, "Cal uno", "", "No", "Calendario"), Row(11, 2, "Cal dos", $"<a href='{Link}'>{Link}</a>", "Si", "Calendario")}, Rows("Calendario", "Calendario Home Page"))
         Assert.Equal({Row(12, 1, "News uno", "<a href='n.html'>n.html</a>", "Si", "News")}, Rows("News", "News Home Page"))
         Assert.Empty(Rows(Nothing, "News Home Page"))
-        Assert.Equal({Row(14, 1, "Raro", "", "Si", "a%26b%27c")}, Rows("a%26b%27c", "News Home Page"))
+        Assert.Equal({Row(14, 1, "Raro &lt;i&gt;&amp;", "", "Si", "a%26b%27c")}, Rows("a%26b%27c", "News Home Page"))
     End Sub
 
     <Fact>

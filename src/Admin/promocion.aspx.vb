@@ -92,7 +92,7 @@ Public Class Admin_Promocion
 
             celda2 = New TableCell()
             With celda2
-                .Controls.Add(New LiteralControl(rwCalendario("cal_Titulo")))
+                .Controls.Add(New LiteralControl(Server.HtmlEncode(Convert.ToString(rwCalendario("cal_Titulo")))))
                 .CssClass = "Lista"
             End With
 
